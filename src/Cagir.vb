@@ -33,6 +33,7 @@ Public Class Cagir
             Try
                 connection = New HubConnectionBuilder().WithUrl(info.GetUrl()).Build()
             Catch e As Exception
+                Throw
             End Try
 
             Await connection.StartAsync()

@@ -3,11 +3,22 @@ Imports System.Net.Http
 Imports Xunit
 
 Public Class CagirTests
+    Private Shared Sub UseSetting(url As String)
+        Dim config = Path.Combine(Path.GetTempPath(), "GarsonCagir.Tests.config")
+        File.WriteAllText(config, "<configuration><appSettings><add key=""qrmenu"" value='{""TenantId"":""t1"",""Url"":""" & url & """}' /></appSettings></configuration>")
+        AppDomain.CurrentDomain.SetData("APP_CONFIG_FILE", config)
+        Configuration.ConfigurationManager.RefreshSection("appSettings")
+    End Sub
+
+    <Fact>
+    Public Async Function MalformedUrlFailsWithItsOwnError() As Task
+        UseSetting("127.0.0.1:5077")
+        Await Assert.ThrowsAsync(Of UriFormatException)(Function() New Cagir("K1").CheckSignalR())
+    End Function
+
     <Fact>
     Public Async Function WaiterCallReachesItsTenantsPosOnce() As Task
-        Dim config = Path.Combine(Path.GetTempPath(), "GarsonCagir.Tests.config")
-        File.WriteAllText(config, "<configuration><appSettings><add key=""qrmenu"" value='{""TenantId"":""t1"",""Url"":""http://127.0.0.1:5077/""}' /></appSettings></configuration>")
-        AppDomain.CurrentDomain.SetData("APP_CONFIG_FILE", config)
+        UseSetting("http://127.0.0.1:5077/")
         Dim server = QrMenu.Program.Build({"--urls", "http://127.0.0.1:5077"})
         Await server.StartAsync()
         Dim cagir As New Cagir("K1")
