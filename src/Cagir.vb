@@ -30,11 +30,7 @@ Public Class Cagir
 
     Private Async Function StartSignalR() As Task
         If info.IsSignalR() Then
-            Try
-                connection = New HubConnectionBuilder().WithUrl(info.GetUrl()).Build()
-            Catch e As Exception
-                Throw
-            End Try
+            connection = New HubConnectionBuilder().WithUrl(info.GetUrl()).Build()
 
             Await connection.StartAsync()
 
