@@ -38,11 +38,11 @@ Public Class Cagir
                 Await connection.InvokeAsync("JoinGroup", info.TenantId)
             End If
 
-            connection.On(Of String, String)("ReceiveMessage", Function(id, message)
+            connection.On(Of String, String)("ReceiveMessage", Sub(id, message)
                                                                    ' With PcCode K1, message 5 and id a7, the event
                                                                    ' receives SR:K1:5:a7.
                                                                    RaiseEvent PosEkraniChanged("SR:" & info.PcCode & ":" & message & ":" & id)
-                                                               End Function)
+                                                               End Sub)
         End If
     End Function
 End Class
